@@ -87,6 +87,27 @@ Public Class Form1
     Private ds As DataSet
     Private bypassPidePaso As Boolean
 
+    Public Sub New()
+        InitializeComponent()
+        ReDim ctrBands(5), posBands(5), ctrAtten(3), posAtten(3), ctrMemBand(4), posMemBand(4), ctrStep(3), posStep(3)
+        ReDim oMem(5, 5, 14), imgBtns(2)
+        For i As Integer = 0 To 5
+            posBands(i) = New Point(xBands + i * 32, yBands)
+            If i < 4 Then posAtten(i) = New Point(xAtt + i * 53, yAtt) : posStep(i) = New Point(xStep, yStepIni + i * yStep)
+            If i < 5 Then posMemBand(i) = New Point(xMemBand, yMemBandIni + i * yMemBand)
+        Next
+        ds = New DataSet
+        puedecerrar = True
+        path = Application.StartupPath & "\"
+        AddHandler Load, AddressOf Form1_Load
+        AddHandler Activated, AddressOf Form1_Activated
+        AddHandler KeyDown, AddressOf Form1_KeyDown
+        AddHandler MouseWheel, AddressOf Form1_MouseWheel
+        AddHandler GotFocus, AddressOf Form1_GotFocus
+        AddHandler FormClosing, AddressOf Form1_FormClosing
+        AddHandler MouseDoubleClick, AddressOf Form1_MouseDoubleClick
+    End Sub
+
     ''' <summary>
     ''' This runs once. btnClose calls it, and Me.Close then raises FormClosing, which calls it
     ''' again. Messages are silenced first so shutdown writes cannot open dialogs. Standby is sent
@@ -881,22 +902,24 @@ Public Class Form1
         ctrBands(nBand).BackgroundImage = Nothing
 
         snder.BackgroundImage = ImageBands.Images(1)
+        ' A band's radio change stays inert, and the direct Ch_Band call acts once.
+        If nBand < 5 Then enUso = -1
         Select Case nBand
             Case 0
                 RadioButton1.Checked = True
-                Ch_Band(RadioButton1, Nothing)
+                enUso = 1 : Ch_Band(RadioButton1, Nothing)
             Case 1
                 RadioButton2.Checked = True
-                Ch_Band(RadioButton2, Nothing)
+                enUso = 1 : Ch_Band(RadioButton2, Nothing)
             Case 2
                 RadioButton3.Checked = True
-                Ch_Band(RadioButton2, Nothing)
+                enUso = 1 : Ch_Band(RadioButton3, Nothing)
             Case 3
                 RadioButton4.Checked = True
-                Ch_Band(RadioButton3, Nothing)
+                enUso = 1 : Ch_Band(RadioButton4, Nothing)
             Case 4
                 RadioButton5.Checked = True
-                Ch_Band(RadioButton4, Nothing)
+                enUso = 1 : Ch_Band(RadioButton5, Nothing)
             Case 5
                 StandbyState()
         End Select
@@ -1833,6 +1856,19 @@ plAgain:
         End Try
 
     End Function
+    ''' <summary>
+    ''' The knob picture turns by n images, and Tunning moves by n within its range, so that
+    ''' Tunning_ValueChanged makes the one-step move and sends register 1.
+    ''' </summary>
+    Public Sub moveKnob(ByVal n As Integer)
+        nKnobImg += n
+        ctrKnob.Invalidate()
+        Tunning.Value = Math.Max(Tunning.Minimum, Math.Min(Tunning.Maximum, Tunning.Value + n))
+    End Sub
+
+    Private Sub panel1_getRct()
+        Panel1.Invalidate()
+    End Sub
     Private Sub Form1_MouseWheel(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
 
         If e.Delta > 0 Then
