@@ -88,6 +88,8 @@ Public Class Form1
     Private bypassPidePaso As Boolean
 
     Public Sub New()
+        ' The designer's radio settings stay inert: nothing is sent before Main opens the device.
+        enUso = -1
         InitializeComponent()
         ReDim ctrBands(5), posBands(5), ctrAtten(3), posAtten(3), ctrMemBand(4), posMemBand(4), ctrStep(3), posStep(3)
         ReDim oMem(5, 5, 14), imgBtns(2)
