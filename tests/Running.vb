@@ -152,6 +152,10 @@ Public Module Running
     ''' <summary>Closes the window with its close button and waits until Main has returned.</summary>
     Public Sub CloseWindow(ByVal frm As Form1)
         Click(frm, "btnClose")
+        Closed()
+    End Sub
+
+    Public Sub Closed()
         mainDone.WaitOne(30000)
     End Sub
 End Module

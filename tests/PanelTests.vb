@@ -1,0 +1,132 @@
+Imports System.IO
+Imports Xunit
+
+Public Class PanelTests
+    Private Shared Sub Wheel(ByVal frm As Form1, ByVal delta As Integer)
+        Raise(frm, "OnMouseWheel", New MouseEventArgs(MouseButtons.None, 0, 0, 0, delta))
+    End Sub
+
+    Private Shared Function Tuning(ByVal frm As Form1) As String
+        Return frm.Controls("tunNum").Text
+    End Function
+
+    <Fact> Public Sub BandsLeaveStandbyAndReturnToIt()
+        Dim frm As Form1 = Start()
+        Try
+            Sent()
+            Click(frm, "ctrBands0")
+            Assert.Equal({"1 1 1 1 1 1 1 0 1", "1 0 0 0 0 1 0 0 2", "0 0 0 0 0 0 0 0 3"}, Sent())
+            Assert.Equal("128", Tuning(frm))
+            Click(frm, "ctrBands4")
+            Assert.Equal({"0 0 0 0 1 1 0 0 2", "0 0 0 0 0 0 0 0 3"}, Sent())
+            Click(frm, "ctrBands2")
+            Assert.Equal({"0 0 1 0 0 1 0 0 2", "0 0 0 0 0 0 0 0 3"}, Sent())
+            Click(frm, "ctrBands5")
+            Dim frames As String() = Sent()
+            Assert.NotEmpty(frames)
+            Assert.All(frames, Sub(f) Assert.StartsWith("0 0 0 0 0 0 0 0", f))
+            Assert.Equal("0", Tuning(frm))
+        Finally
+            CloseWindow(frm)
+        End Try
+    End Sub
+
+    <Fact> Public Sub KeysAndWheelMoveOneStepWithinTheScale()
+        Dim frm As Form1 = Start()
+        Try
+            Click(frm, "ctrBands0")
+            Sent()
+            Key(frm, Keys.Right)
+            Assert.Equal("133", Tuning(frm))
+            Assert.Equal({"0 1 0 1 1 1 1 0 1"}, Sent())
+            Wheel(frm, -120)
+            Assert.Equal("128", Tuning(frm))
+            Key(frm, Keys.Left)
+            Wheel(frm, 120)
+            Assert.Equal("128", Tuning(frm))
+            Click(frm, "ctrStep0")
+            For i As Integer = 1 To 14
+                Key(frm, Keys.Right)
+            Next
+            Assert.Equal("255", Tuning(frm))
+            Assert.Equal(255, CType(frm.Controls("Tunning"), HScrollBar).Value)
+            For i As Integer = 1 To 27
+                Key(frm, Keys.Left)
+            Next
+            Assert.Equal("0", Tuning(frm))
+            Assert.Equal("1 1 1 1 1 1 1 1 1", Sent().Last())
+        Finally
+            CloseWindow(frm)
+        End Try
+    End Sub
+
+    <Fact> Public Sub StepButtonsSetTheStep()
+        Dim frm As Form1 = Start()
+        Try
+            Click(frm, "ctrBands1")
+            Dim expected As Integer = 128
+            For Each s As Integer In {0, 1, 2, 3}
+                Click(frm, "ctrStep" & s)
+                Key(frm, Keys.Right)
+                expected += {10, 5, 2, 1}(s)
+                Assert.Equal(expected.ToString, Tuning(frm))
+            Next
+        Finally
+            CloseWindow(frm)
+        End Try
+    End Sub
+
+    <Fact> Public Sub AntennaAttenuatorAndPreamplifierSendRegister3()
+        Dim frm As Form1 = Start()
+        Try
+            Sent()
+            Click(frm, "ctrAnt2")
+            Assert.Empty(Sent())
+            Click(frm, "ctrBands0")
+            Sent()
+            Click(frm, "ctrAnt2")
+            Assert.Equal({"1 0 0 0 0 0 0 0 3"}, Sent())
+            Click(frm, "ctrAtten1")
+            Assert.Equal({"1 1 0 0 0 0 0 0 3"}, Sent())
+            Click(frm, "ctrAtten2")
+            Assert.Equal({"1 0 1 0 0 0 0 0 3"}, Sent())
+            Click(frm, "ctrAtten3")
+            Assert.Equal({"1 1 1 0 0 0 0 0 3"}, Sent())
+            Click(frm, "ctrPreAmpl")
+            Assert.Equal({"1 1 1 0 1 0 0 0 3", "1 1 1 1 1 0 0 0 3"}, Sent())
+            Click(frm, "ctrAnt1")
+            Assert.Equal({"0 1 1 1 1 0 0 0 3"}, Sent())
+            Click(frm, "ctrPreAmpl")
+            Assert.Equal({"0 1 1 0 1 0 0 0 3", "0 1 1 0 0 0 0 0 3"}, Sent())
+            Click(frm, "ctrAtten0")
+            Assert.Equal({"0 0 0 0 0 0 0 0 3"}, Sent())
+        Finally
+            CloseWindow(frm)
+        End Try
+    End Sub
+
+    <Fact> Public Sub MinimizeAboutAndCloseFromTheCorner()
+        Dim frm As Form1 = Start()
+        Try
+            ' Until openbox has taken on the new window it drops a minimize, so the click is repeated.
+            WaitFor(Function()
+                        Click(frm, "btnMinimize")
+                        Threading.Thread.Sleep(500)
+                        Return CBool(frm.Invoke(Function() frm.WindowState = FormWindowState.Minimized))
+                    End Function)
+            Click(frm, "btnAbout", False)
+            Dim about As Form3 = WaitFor(Function() Application.OpenForms.OfType(Of Form3).FirstOrDefault(Function(f) f.Visible))
+            about.Invoke(Sub() about.Close())
+            WaitFor(Function() Not about.Visible)
+        Catch
+            CloseWindow(frm)
+            Throw
+        End Try
+        File.Delete(Path.Combine(Application.StartupPath, "propbag.xml"))
+        Sent()
+        Raise(frm, "OnMouseDoubleClick", New MouseEventArgs(MouseButtons.Left, 2, 10, 10, 0))
+        Closed()
+        Assert.Equal("0 0 0 0 0 0 0 0 3", Sent().Reverse().Skip(1).First())
+        Assert.True(File.Exists(Path.Combine(Application.StartupPath, "propbag.xml")))
+    End Sub
+End Class
