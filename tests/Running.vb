@@ -127,6 +127,15 @@ Public Module Running
         Return text
     End Function
 
+    ''' <summary>Answers the open-file dialog with this file.</summary>
+    Public Sub ChooseFile(ByVal file As String)
+        Dim dlg As Form = WaitFor(Function() Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Text = "Open" AndAlso f.Visible))
+        dlg.BeginInvoke(Sub()
+                            dlg.Controls.OfType(Of ComboBox).First(Function(c) c.Text = "").Text = file
+                            dlg.Controls.OfType(Of Button).First(Function(b) b.Text = "Open").PerformClick()
+                        End Sub)
+    End Sub
+
     Public Function GetField(ByVal frm As Form1, ByVal name As String) As Object
         Return GetType(Form1).GetField(name, Members).GetValue(frm)
     End Function
