@@ -108,11 +108,12 @@ Public Class PanelTests
     <Fact> Public Sub MinimizeAboutAndCloseFromTheCorner()
         Dim frm As Form1 = Start()
         Try
-            ' Until openbox has taken on the new window it drops a minimize, so the click is repeated.
+            Click(frm, "btnMinimize")
+            ' Mono reads the state back from _NET_WM_STATE, which openbox may leave empty; WM_STATE
+            ' tells what the window manager did with the window.
             WaitFor(Function()
-                        Click(frm, "btnMinimize")
-                        Threading.Thread.Sleep(500)
-                        Return CBool(frm.Invoke(Function() frm.WindowState = FormWindowState.Minimized))
+                        Dim xprop As New Diagnostics.ProcessStartInfo("xprop", "-name """ & frm.Text & """ WM_STATE") With {.UseShellExecute = False, .RedirectStandardOutput = True}
+                        Return Diagnostics.Process.Start(xprop).StandardOutput.ReadToEnd().Contains("Iconic")
                     End Function)
             Click(frm, "btnAbout", False)
             Dim about As Form3 = WaitFor(Function() Application.OpenForms.OfType(Of Form3).FirstOrDefault(Function(f) f.Visible))
