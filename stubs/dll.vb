@@ -6,14 +6,14 @@ Imports System.Runtime.CompilerServices
 ''' <summary>
 ''' Stand-in for the preselector's USB driver DLL and for user32's ShowWindow, compiled into the
 ''' program because neither Windows DLL exists here. The bytes written between openIO and close
-''' are one message to the device; each is printed on standard output and acted on: registers
-''' 1–3, and the bootloader that stores firmware blocks and gives them back on verify. With the
-''' environment setting PRESEL_NO_DEVICE=1 the device is absent and openIO returns 0.
+''' are one message to the device. Each is printed on standard output, where the register frames
+''' (9 bytes, byte 8 = 1, 2 or 3) show, and the bootloader's messages are acted on: it stores
+''' firmware blocks and gives them back on verify. With the environment setting PRESEL_NO_DEVICE=1
+''' the device is absent and openIO returns 0.
 ''' </summary>
 Public Module dll
     Private message As New List(Of Byte)
     Private answers As New Queue(Of Byte)
-    Private registers(3) As Byte
     Private memory As New Dictionary(Of Integer, Byte)
     Private address As Integer
     Private after17, dataNext As Boolean
@@ -42,10 +42,10 @@ Public Module dll
     End Function
 
     ''' <summary>
-    ''' Ends the message and acts on it. A 9-byte message with byte 8 = 1, 2 or 3 sets that register
-    ''' from bits 0–7. The bootloader takes {4, hi, mid, lo} (address, answers &amp;H1B), then &amp;H17
-    ''' and one command byte: 8 answers status 2, 9 stores the next message at the address and
-    ''' answers 33, 7 answers the two bytes stored at the address and status 0.
+    ''' Ends the message, prints it and acts on it. The bootloader takes {4, hi, mid, lo} (address,
+    ''' answers &amp;H1B), then &amp;H17 and one command byte: 8 answers status 2, 9 stores the next
+    ''' message at the address and answers 33, 7 answers the two bytes stored at the address and
+    ''' status 0.
     ''' </summary>
     Public Function close() As Int32
         Dim m() As Byte = message.ToArray()
@@ -58,11 +58,6 @@ Public Module dll
             Next
             dataNext = False
             answers.Enqueue(33)
-        ElseIf m.Length = 9 AndAlso m(8) >= 1 AndAlso m(8) <= 3 Then
-            registers(m(8)) = 0
-            For i As Integer = 0 To 7
-                If m(i) <> 0 Then registers(m(8)) = registers(m(8)) Or CByte(1 << i)
-            Next
         ElseIf m.Length = 4 AndAlso m(0) = 4 Then
             address = (m(1) * 256 + m(2)) * 256 + m(3)
             answers.Enqueue(&H1B)
