@@ -6,10 +6,6 @@ Public Class PanelTests
         Raise(frm, "OnMouseWheel", New MouseEventArgs(MouseButtons.None, 0, 0, 0, delta))
     End Sub
 
-    Private Shared Function Tuning(ByVal frm As Form1) As String
-        Return frm.Controls("tunNum").Text
-    End Function
-
     <Fact> Public Sub BandsLeaveStandbyAndReturnToIt()
         Dim frm As Form1 = Start()
         Try
@@ -123,11 +119,11 @@ Public Class PanelTests
             CloseWindow(frm)
             Throw
         End Try
-        File.Delete(Path.Combine(Application.StartupPath, "propbag.xml"))
+        File.Delete(Bag)
         Sent()
         Raise(frm, "OnMouseDoubleClick", New MouseEventArgs(MouseButtons.Left, 2, 10, 10, 0))
         Closed()
         Assert.Equal("0 0 0 0 0 0 0 0 3", Sent().Reverse().Skip(1).First())
-        Assert.True(File.Exists(Path.Combine(Application.StartupPath, "propbag.xml")))
+        Assert.True(File.Exists(Bag))
     End Sub
 End Class

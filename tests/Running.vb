@@ -136,6 +136,14 @@ Public Module Running
                         End Sub)
     End Sub
 
+    ''' <summary>The presets file, beside the program that Main runs in.</summary>
+    Public ReadOnly Property Bag As String = Path.Combine(Application.StartupPath, "propbag.xml")
+
+    ''' <summary>The tuning position the window shows.</summary>
+    Public Function Tuning(ByVal frm As Form1) As String
+        Return frm.Controls("tunNum").Text
+    End Function
+
     Public Function GetField(ByVal frm As Form1, ByVal name As String) As Object
         Return GetType(Form1).GetField(name, Members).GetValue(frm)
     End Function
