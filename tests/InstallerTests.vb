@@ -8,11 +8,11 @@ Public Class InstallerTests
     End Function
 
     <Fact> Public Sub InstallStartsTheDriverInstallerOfTheFolder()
-        Dim folder As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName
+        Dim folder As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "Driver Folder " & Path.GetRandomFileName())).FullName
         Dim driver As String = Path.Combine(folder, "DPInst.exe")
         File.WriteAllText(driver, "#!/bin/sh" & vbLf & "echo ""$*"" > """ & folder & "/args""" & vbLf)
-        Diagnostics.Process.Start("chmod", "+x " & driver).WaitForExit()
-        Installer(folder).Install(New Hashtable)
+        Diagnostics.Process.Start("chmod", "+x """ & driver & """").WaitForExit()
+        Threading.Tasks.Task.Run(Sub() Install.Main({"/name=" & folder}))
         Assert.Equal("/F /LM /el", WaitFor(Function() If(File.Exists(folder & "/args") AndAlso New FileInfo(folder & "/args").Length > 0, File.ReadAllText(folder & "/args").Trim(), Nothing)))
     End Sub
 
