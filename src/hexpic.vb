@@ -77,8 +77,8 @@ Public Class HexPic
             addr = deHex(e, 3) * 256 + deHex(e, 5)
 
             chk = chk + addr
+            addr1 = addr
             If potpic1016F = True Then
-                addr1 = addr
                 addr = addr / 2
             End If
 
@@ -201,7 +201,7 @@ Public Class HexPic
             If chk1 = 256 Then chk1 = 0
             ' On a mismatch the line's data stays stored and Add still returns True.
             If chk1 <> deHex(e, e.Length - 2) Then
-                System.Windows.Forms.MessageBox.Show("Error in checksum in: " & e & " at line" & dir.Length)
+                System.Windows.Forms.MessageBox.Show("Error in checksum in: " & e & " at line" & If(dir Is Nothing, 0, dir.Length))
                 Index = 3
             End If
             Add = True
@@ -282,11 +282,11 @@ Public Class HexPic
                 mdir = Hex(dir1)
             End If
 
+            mdir = Hex(dir1)
+
             If es1012F = True Then
                 mdir = Hex(dir1 * 2)
             End If
-
-            mdir = Hex(dir1)
 
             If Len(mdir) > 8 Then
                 mdir = Mid(mdir, 1, 8)

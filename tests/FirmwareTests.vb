@@ -98,6 +98,17 @@ Public Class FirmwareTests
         Assert.StartsWith("Error in checksum in: :0234040011220000", Answer(DialogResult.OK))
         Assert.True(WaitFor(Function() result))
         Assert.Equal(&H2211, hp.val(Array.IndexOf(hp.dir, &H3404)))
+        hp = New HexPic
+        Assert.True(hp.Add(Record(&H400E, {&H84, &H3F}), "16F628", False, &H400E, &H400E, True, message))
+        Assert.True(hp.confPresent)
+        Dim table As New DataTable
+        For c As Integer = 0 To 5
+            table.Columns.Add(c.ToString)
+        Next
+        table.Rows.Add("000010", "1234", "5678", "FFFF", "FFFF", "")
+        Dim saved As New MemoryStream
+        HexPic.saveHex(table, saved, True, 8190)
+        Assert.Contains(":080020003412", Text.Encoding.ASCII.GetString(saved.ToArray()))
     End Sub
 
     <Fact> Public Sub FileOpenCompletesEachPageIntoRows()
