@@ -2080,10 +2080,10 @@ Compgrita:
                         ReDim Preserve valtmp(nC1)
                     End If
                     ' Blank fill before the data is 65535, replaced by &H3FFF under np1012 and by
-                    ' &HFFF whenever np1216 is False.
+                    ' &HFFF when np1012 is set and np1216 is not.
                     dirtmp(nC1) = ndatinipag : valtmp(nC1) = 65535
                     If np1012 Then valtmp(nC1) = &H3FFF
-                    If np1216 = False Then valtmp(nC1) = &HFFF
+                    If np1012 = True And np1216 = False Then valtmp(nC1) = &HFFF
                     ndatinipag = ndatinipag + salto
                     nC1 = nC1 + 1
                 Loop
@@ -2109,8 +2109,7 @@ RestoEnc:
                         ReDim Preserve valtmp(nC1)
                     End If
 
-                    ' After the data the same fill applies, but here &HFFF is used only when
-                    ' np1012 is set and np1216 is not.
+                    ' After the data the same fill applies.
                     dirtmp(nC1) = ndatinipag : valtmp(nC1) = 65535
                     If np1012 Then valtmp(nC1) = &H3FFF
                     If np1012 = True And np1216 = False Then valtmp(nC1) = &HFFF

@@ -120,7 +120,7 @@ Public Class FirmwareTests
             Assert.Equal("Hex file doesn't contain configuration word.", Answer(DialogResult.OK))
             Dim rows As Object = GetField(frm, "DT1").Rows
             Assert.Equal(2, rows.Count)
-            Assert.Equal({"003400", "0FFF", "0FFF", "2211", "4433"}, Enumerable.Range(0, 5).Select(Function(i) CStr(rows(0)(i))))
+            Assert.Equal({"003400", "FFFF", "FFFF", "2211", "4433"}, Enumerable.Range(0, 5).Select(Function(i) CStr(rows(0)(i))))
             Assert.Equal({"003408", "6655", "8877", "FFFF", "FFFF"}, Enumerable.Range(0, 5).Select(Function(i) CStr(rows(1)(i))))
         Finally
             CloseWindow(frm)
