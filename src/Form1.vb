@@ -1146,6 +1146,7 @@ porPictureBox:
         Else
             e.Graphics.DrawString("x" & stepValues(cC).ToString, aFont, Brushes.White, New Point(5, 7))
         End If
+        aFont.Dispose()
     End Sub
     Private Sub MemBand_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs)
 
@@ -1154,6 +1155,7 @@ porPictureBox:
         Dim cC As Integer = 1 + Integer.Parse(Strings.Right(cP.Name, 1))
         Dim aFont As New Font("Arial", 10, FontStyle.Bold)
         e.Graphics.DrawString(cC.ToString, aFont, Brushes.White, New Point(3, -2))
+        aFont.Dispose()
     End Sub
     ''' <summary>
     ''' The slot number is the last digit of the control name plus 1, so ctrMemBand3 is slot 4. With
