@@ -1442,7 +1442,7 @@ finMem:
                 dirLimite = ultimaDir + 15
                 If Hex(ultimaDir) = "300008" Then
                     Try
-                        dirLimite = (Integer.Parse(ds.Tables(0).Rows(ultimaDir - 3)(0), Globalization.NumberStyles.HexNumber))
+                        dirLimite = (Integer.Parse(ds.Tables(0).Rows(ds.Tables(0).Rows.Count - 3)(0), Globalization.NumberStyles.HexNumber))
 
                     Catch ex As Exception
                     End Try
@@ -1987,7 +1987,7 @@ plAgain:
     End Sub
     ''' <summary>
     ''' This loads an Intel HEX file into ds/DT1 and completes every touched page with blank words.
-    ''' Exceptions are swallowed.
+    ''' An exception drops the loaded table, so an earlier file is not flashed in its place.
     ''' </summary>
     Public Sub fileOpen(ByVal fs As System.IO.FileStream)
         Dim Contenedor(fs.Length - 1) As Byte
@@ -2153,6 +2153,7 @@ RestoEnc:
         Catch ex As Exception
             Dim mens As String = ex.ToString
             Dim tmp As String = mens
+            DT1 = Nothing
         End Try
     End Sub
 
