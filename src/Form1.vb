@@ -459,9 +459,7 @@ Public Class Form1
                 fileStreamOut.Close()
             Catch ex As Exception
             End Try
-            Dim estring As String = e.ToString
-            Dim tmp As String = estring
-            MessageBox.Show(estring)
+            MessageBox.Show(e.ToString)
         End Try
     End Sub
 
@@ -510,15 +508,11 @@ Public Class Form1
                         Next
                     Next
                 Catch ex As Exception
-                    Dim mens As String = ex.ToString
-                    Dim tmp As String = mens
                 End Try
                 fileStreamIn.Close()
                 Return b
             End If
         Catch ex As Exception
-            Dim mens As String = ex.ToString
-            Dim tmp As String = mens
             Return Nothing
         End Try
     End Function
@@ -1081,7 +1075,6 @@ porPictureBox:
             e.Graphics.DrawImage(My.Resources.Resources.Aguja, 60 + posNeedle, 0)
             e.Graphics.DrawImage(My.Resources.Resources.Scale2b, New Point(0, 0))
         Catch ex As Exception
-            Dim tmp = ex.ToString
         End Try
     End Sub
 
@@ -2135,24 +2128,9 @@ RestoEnc:
                     Form1.messageboxShow("Hex file doesn't contain configuration word.")
                 End If
             End If
-            Dim fechaArch As Date = System.IO.File.GetLastWriteTime(fs.Name)
-
-            Dim tmpLe() As String = Split(fs.Name, "\")
-            Try
-
-            Catch ex As Exception
-                Dim mens As String = ex.ToString
-                Dim tmp As String = mens
-
-
-            End Try
-
-
             Return
 
         Catch ex As Exception
-            Dim mens As String = ex.ToString
-            Dim tmp As String = mens
             DT1 = Nothing
         End Try
     End Sub
@@ -2251,9 +2229,7 @@ RestoEnc:
             Return
 
         Catch ex As Exception
-            Dim mens As String = ex.ToString
-            Dim tmp As String = mens
-            messageboxShow(mens)
+            messageboxShow(ex.ToString)
         End Try
     End Sub
     ''' <summary>

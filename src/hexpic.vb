@@ -211,9 +211,8 @@ Public Class HexPic
                 Exit Function
             End If
             Dim debugString As String = ex.ToString & vbCrLf & e
-            Dim fmessage As String = debugString
 
-            System.Windows.Forms.MessageBox.Show(debugString.ToString)
+            System.Windows.Forms.MessageBox.Show(debugString)
         End Try
 
     End Function
