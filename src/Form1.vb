@@ -190,10 +190,7 @@ Public Class Form1
         imgBtns(2) = btnClose.Image
 
         Me.TransparencyKey = Color.FromArgb(13172478)
-        Dim nX, nY As Integer
-        Dim cPoint As Object = New Rectangle(600, 300, 110, 110)
-        nX = 140
-        nY = 82
+        Dim nX As Integer
 
         For nX = 0 To ctrBands.Length - 1
             ctrBands(nX) = New PictureBox
@@ -259,8 +256,6 @@ Public Class Form1
         For win32err = 1 To 4
             If hOut > 0 Then Return True
             If prueba Then Return True
-            Dim out_pipe As String
-            Dim devId As String = ""
             hUSB = dll.openIO()
             If hUSB > 0 Then
                 hIn = 1
@@ -276,11 +271,11 @@ Public Class Form1
     ''' touching b.
     ''' </summary>
     Private Function read(ByRef b() As Byte) As Integer
-        Dim tempRead, numRead As Int32
+        Dim numRead As Int32
         open()
         If prueba = False Then
             numRead = 0
-            tempRead = dll.read(hIn, b(0), b.Length, numRead)
+            dll.read(hIn, b(0), b.Length, numRead)
             Application.DoEvents()
         Else
             Return b.Length
@@ -290,9 +285,9 @@ Public Class Form1
     End Function
 
     Private Function readnew(ByRef b As Byte, ByVal length As Integer) As Integer
-        Dim tempRead, numRead As Int32
+        Dim numRead As Int32
         open()
-        tempRead = dll.read(hIn, b, length, numRead)
+        dll.read(hIn, b, length, numRead)
         Application.DoEvents()
         cerrar()
         Return numRead
@@ -309,11 +304,10 @@ Public Class Form1
     ''' wrSilent a short write counts as success.
     ''' </summary>
     Private Function write(ByVal b() As Byte) As Integer
-        Dim tempWrite, numWritten As Int32
+        Dim numWritten As Int32
         Dim numWrittenTotal As Int32
         Dim numWrittenByte As Int32
         Dim i As Integer = 0
-        Dim j As Integer
         Dim leng, ii As Integer
         open()
         Do
@@ -331,15 +325,15 @@ Public Class Form1
                 If b.Length <= leng Then
                     numWrittenTotal = 0
                     For ii = 0 To b.Length - 1
-                        tempWrite = dll.write(hOut, b(ii), 1, numWrittenByte)
+                        dll.write(hOut, b(ii), 1, numWrittenByte)
                         numWrittenTotal += numWrittenByte
                     Next
                 Else
                     For ii = 0 To b.Length Step leng
                         If ii + leng <= b.Length Then
-                            tempWrite = dll.write(hOut, b(ii), leng, numWritten)
+                            dll.write(hOut, b(ii), leng, numWritten)
                         Else
-                            tempWrite = dll.write(hOut, b(ii), b.Length - ii, numWritten)
+                            dll.write(hOut, b(ii), b.Length - ii, numWritten)
                         End If
                         numWrittenTotal += numWritten
                     Next
@@ -371,7 +365,7 @@ Public Class Form1
     ''' short write.
     ''' </summary>
     Private Function W(ByVal b() As Byte) As Integer
-        Dim tempWrite, numWritten As Int32
+        Dim numWritten As Int32
         Dim numWrittenTotal As Int32
         Dim numWrittenByte As Int32
         open()
@@ -381,16 +375,16 @@ Public Class Form1
             If b.Length <= leng Then
                 numWrittenTotal = 0
                 For i As Integer = 0 To b.Length - 1
-                    tempWrite = dll.write(hOut, b(i), 1, numWrittenByte)
+                    dll.write(hOut, b(i), 1, numWrittenByte)
                     numWrittenTotal += numWrittenByte
                 Next
                 Application.DoEvents()
             Else
                 For ii As Integer = 0 To b.Length Step leng
                     If ii + leng <= b.Length Then
-                        tempWrite = dll.write(hOut, b(ii), leng, numWritten)
+                        dll.write(hOut, b(ii), leng, numWritten)
                     Else
-                        tempWrite = dll.write(hOut, b(ii), b.Length - ii, numWritten)
+                        dll.write(hOut, b(ii), b.Length - ii, numWritten)
                     End If
                     numWrittenTotal += numWritten
                 Next
@@ -471,7 +465,7 @@ Public Class Form1
     Private Function CargaSoap() As Hashtable
 
         Dim fileStreamIn As System.IO.FileStream
-        Dim b, h As Hashtable
+        Dim b As Hashtable
         b = Nothing
         Dim filename As String = path & "\propbag.xml"
 
@@ -811,8 +805,6 @@ Public Class Form1
         If enUso < 2 Then Return
         memEnCurso = -1
 
-        Dim snder As RadioButton = sender
-        Dim nAtten As Integer = Integer.Parse(Mid(snder.Name, 12, 1))
         Dim b(8) As Byte
 
         Select Case True
@@ -894,7 +886,6 @@ Public Class Form1
                 ctrBands(i).BackgroundImage = ImageBands.Images(0)
             End If
         Next
-        nBand = nBand
         ctrBands(nBand).BackgroundImage = Nothing
 
         snder.BackgroundImage = ImageBands.Images(1)
@@ -957,7 +948,6 @@ Public Class Form1
             RadioButton12.Checked = False
             Exit Sub
         End If
-        nAtten = nAtten
         ctrAtten(nAtten).Location = New Point(posAtten(nAtten).X, posAtten(nAtten).Y)
         snder.BackgroundImage = ImageAtten.Images(1)
         Select Case nAtten
@@ -1353,12 +1343,12 @@ finMem:
         Dim i2 As Integer
         Dim dirLimite, dirFinal, finOriginal, lastDir As Integer
         Try
-            Dim ibuff, j, tmp1, tmp2, i, a, c, e, contdatos As Integer
-            Dim direnHex, a0, a1, a2, tmp As String
+            Dim j, tmp2, i, a, c As Integer
+            Dim tmp As String
 
             Dim contenido, numbytes, numBytes1, totalBytes, posByte1 As Integer
 
-            Dim apun, aant, fBand(), mindir1, ultimaDir As Integer
+            Dim apun, aant, mindir1, ultimaDir As Integer
 
 
             ' For codes below 100, with no loaded table and no inline data, there is nothing to
@@ -1470,7 +1460,6 @@ CalculaB1:
                 b2(a) = CByte(Integer.Parse(Mid(fin, 3, 2), Globalization.NumberStyles.HexNumber)) : a = a + 1
                 b2(a) = CByte(Integer.Parse(Mid(fin, 5, 2), Globalization.NumberStyles.HexNumber)) : a = a + 1
             End If
-            Dim risTotal As Integer
 
             If REPROGRAMAR = False Then
                 If rdwr = 0 Or rdwr = 10 Or rdwr = 11 Then
@@ -1913,7 +1902,7 @@ plAgain:
 
     Private Sub btnAbout_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnAbout.Click
         Dim Form3 As New Form3
-        Dim result As DialogResult = Form3.ShowDialog(Me)
+        Form3.ShowDialog(Me)
     End Sub
 
 
@@ -1986,7 +1975,6 @@ plAgain:
         Dim Contenedor(fs.Length - 1) As Byte
         Try
 
-            Dim linea() As String
             Dim lineaH As String = ""
             fs.Read(Contenedor, 0, CType(fs.Length, Integer))
             txt = System.Text.Encoding.ASCII.GetString(Contenedor)
@@ -2001,7 +1989,6 @@ plAgain:
             Dim tmpLin() As String = Split(txt, vbCrLf)
 
             Dim linea1 As String = ""
-            Dim msg1, msg2, msg3, msg4 As String
             Dim nL As Integer
             hp.initCero = True
 
@@ -2039,9 +2026,9 @@ siguelin:
                 ReDim Preserve hp.dir(UBound(hp.dir) - 1)
                 ReDim Preserve hp.val(UBound(hp.val) - 1)
             Loop
-            Dim lin1, lin2 As Integer
+            Dim lin1 As Integer
 
-            Dim nComp, nC1, ncho As Integer
+            Dim nC1 As Integer
             Dim salto As Integer
             Dim ndatinipag As Integer
             Dim ndatfinpag As Integer
@@ -2142,7 +2129,6 @@ RestoEnc:
     ''' </summary>
     Public Sub fillRows(ByVal dr1() As Integer, ByVal val() As Integer, ByVal ind() As Integer, ByVal nuevaTabla As Boolean)
 
-        Dim sumnCeros As Integer
 
 
         Try
@@ -2151,7 +2137,6 @@ RestoEnc:
 
                 DT1 = New DataTable
                 For nn As Integer = 0 To 5
-                    Dim cl = New DataColumn(nn.ToString)
                     DT1.Columns.Add(New DataColumn(nn.ToString, GetType(String)))
                 Next
                 ds.Tables.Add(DT1)
@@ -2159,8 +2144,7 @@ RestoEnc:
                 DT1 = ds.Tables(0)
             End If
 
-            Dim nX, newNumbl, nY, newDir, cont, cont1, pos, nXre As Integer
-            Dim dr2 As Integer
+            Dim nX, newNumbl, nY, newDir, cont, cont1, nXre As Integer
             For nX = 0 To dr1.Length - 1
                 newNumbl = CInt(Math.Floor(dr1(nX) / 8))
                 Dim DR As DataRow = DT1.NewRow()
@@ -2198,7 +2182,7 @@ RestoEnc:
                     ' Values are looked up through ind(nY), not by the position in val.
                     DR(cont1) = H4(val(ind(nY)))
                     cont = Integer.Parse(Mid(DR(cont1), 3, 2), Globalization.NumberStyles.HexNumber)
-                    Dim cont2, righ As Integer
+                    Dim cont2 As Integer
                     cont2 = Integer.Parse(Mid(DR(cont1), 1, 2), Globalization.NumberStyles.HexNumber)
                     ' Bytes outside printable 0x21–0x7E show as "+" (43), with the low byte first
                     ' as in the transfer order.
