@@ -253,7 +253,7 @@ Public Class Form1
         ' There are up to four attempts, and each failure shows a message. An existing handle or
         ' prueba returns True at once. hIn and hOut are set to 1 only as markers that a handle
         ' exists.
-        For win32err = 1 To 4
+        For attempt = 1 To 4
             If hOut > 0 Then Return True
             If prueba Then Return True
             hUSB = dll.openIO()
@@ -420,7 +420,7 @@ Public Class Form1
     ''' </summary>
     Private Sub GuardarSoap()
         Dim fileStreamOut As System.IO.FileStream = Nothing
-        Dim nBanda, nAtten, nBase As Integer
+        Dim nBanda, nSlot, nField As Integer
         Try
             Dim filename As String
             filename = path & "\propbag.xml"
@@ -437,9 +437,9 @@ Public Class Form1
             'Serialize the Hashtable into the file
             Dim h As New Hashtable
             For nBanda = 1 To 5
-                For nAtten = 1 To 5
-                    For nBase = 0 To 14
-                        h.Add(nBanda.ToString & "_" & nAtten.ToString & "_" & nBase.ToString, oMem(nBanda, nAtten, nBase))
+                For nSlot = 1 To 5
+                    For nField = 0 To 14
+                        h.Add(nBanda.ToString & "_" & nSlot.ToString & "_" & nField.ToString, oMem(nBanda, nSlot, nField))
                     Next
                 Next
             Next
@@ -475,9 +475,9 @@ Public Class Form1
         Try
             If System.IO.File.Exists(filename) = False Then
                 For nBanda As Integer = 1 To 5
-                    For nAtten As Integer = 1 To 5
-                        oMem(nBanda, nAtten, 0) = -1
-                        oMem(nBanda, nAtten, 1) = -1
+                    For nSlot As Integer = 1 To 5
+                        oMem(nBanda, nSlot, 0) = -1
+                        oMem(nBanda, nSlot, 1) = -1
                     Next
                 Next
                 Return Nothing
@@ -486,17 +486,17 @@ Public Class Form1
                 Try
                     b = soapFormatter.Deserialize(fileStreamIn)
                     For nBanda As Integer = 1 To 5
-                        For nAtten As Integer = 1 To 5
-                            Dim nBase As Integer
-                            nBase = 0
-                            oMem(nBanda, nAtten, nBase) = b(nBanda.ToString & "_" & nAtten.ToString & "_" & nBase.ToString)
-                            nBase = 1
-                            oMem(nBanda, nAtten, nBase) = b(nBanda.ToString & "_" & nAtten.ToString & "_" & nBase.ToString)
-                            For nBase = 6 To 14
+                        For nSlot As Integer = 1 To 5
+                            Dim nField As Integer
+                            nField = 0
+                            oMem(nBanda, nSlot, nField) = b(nBanda.ToString & "_" & nSlot.ToString & "_" & nField.ToString)
+                            nField = 1
+                            oMem(nBanda, nSlot, nField) = b(nBanda.ToString & "_" & nSlot.ToString & "_" & nField.ToString)
+                            For nField = 6 To 14
                                 Try
-                                    oMem(nBanda, nAtten, nBase) = CBool(b(nBanda.ToString & "_" & nAtten.ToString & "_" & nBase.ToString))
+                                    oMem(nBanda, nSlot, nField) = CBool(b(nBanda.ToString & "_" & nSlot.ToString & "_" & nField.ToString))
                                 Catch ex As Exception
-                                    oMem(nBanda, nAtten, nBase) = False
+                                    oMem(nBanda, nSlot, nField) = False
                                 End Try
                             Next
                         Next
@@ -1021,24 +1021,24 @@ Public Class Form1
         If RadioButton8.Checked = True AndAlso bypassPidePaso = False Then Return
         Dim snder As PictureBox
         Dim i As Integer
-        Dim nAtten As Integer = -1
+        Dim nStep As Integer = -1
 
         Dim stepValues() As Integer = {10, 5, 2, 1}
-        Dim cosaS As Integer
+        Dim givenStep As Integer
         Try
-            cosaS = CInt(sender)
-            stepValue = cosaS
+            givenStep = CInt(sender)
+            stepValue = givenStep
 
-            nAtten = Array.IndexOf(stepValues, cosaS)
+            nStep = Array.IndexOf(stepValues, givenStep)
             For i = 0 To ctrStep.Length - 1
-                If nAtten = i Then
+                If nStep = i Then
                     ctrStep(i).BackgroundImage = ImageStep.Images(1)
                 Else
                     ctrStep(i).BackgroundImage = ImageStep.Images(0)
                 End If
             Next
         Catch ex As Exception
-            nAtten = -1
+            nStep = -1
             GoTo porPictureBox
         End Try
         Return
@@ -1075,31 +1075,27 @@ porPictureBox:
     Private Sub ctrMem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ctrMem.Click
         If RadioButton8.Checked = True AndAlso bypassPidePaso = False Then Return
         memEnCurso = 0
-        Dim no, nn, nBand As Integer
+        Dim nn, nBand As Integer
 
         For nn = 1 To 1
             For nX As Integer = 0 To ctrMemBand.Length - 1
-                no = nX
-                ctrMemBand(no).BackgroundImage = ImageMemBand.Images(1)
-                ctrMemBand(no).Refresh()
+                ctrMemBand(nX).BackgroundImage = ImageMemBand.Images(1)
+                ctrMemBand(nX).Refresh()
                 Thread.Sleep(20)
             Next
             For nX As Integer = 0 To ctrMemBand.Length - 1
-                no = nX
-                ctrMemBand(no).BackgroundImage = ImageMemBand.Images(0)
-                ctrMemBand(no).Refresh()
+                ctrMemBand(nX).BackgroundImage = ImageMemBand.Images(0)
+                ctrMemBand(nX).Refresh()
                 Thread.Sleep(20)
             Next
             For nX As Integer = ctrMemBand.Length - 1 To 0 Step -1
-                no = nX
-                ctrMemBand(no).BackgroundImage = ImageMemBand.Images(1)
-                ctrMemBand(no).Refresh()
+                ctrMemBand(nX).BackgroundImage = ImageMemBand.Images(1)
+                ctrMemBand(nX).Refresh()
                 Thread.Sleep(20)
             Next
             For nX As Integer = 0 To ctrMemBand.Length - 1
-                no = nX
-                ctrMemBand(no).BackgroundImage = ImageMemBand.Images(0)
-                ctrMemBand(no).Refresh()
+                ctrMemBand(nX).BackgroundImage = ImageMemBand.Images(0)
+                ctrMemBand(nX).Refresh()
                 Thread.Sleep(20)
             Next
         Next

@@ -39,20 +39,20 @@ Public Class HexPic
         Dim posic As Integer = 0
         Dim valEncont As Integer
 
-        Dim potpic1016F As Boolean = False
-        Dim potpic12f1012 As Boolean = False
+        Dim halveAddr As Boolean = False
+        Dim pic10F12F50x As Boolean = False
 
 
         ' For these parts the file addresses count bytes, so addr is halved below: byte address
         ' 0x0100 becomes word 0x80.
         If np1012f = True Or Mid(nompic, 1, 3) = "10F" Or nompic = "12F508" Or nompic = "12F509" Then
-            potpic1016F = True
+            halveAddr = True
         End If
 
         ' This decides whether the configuration address is matched against addr1 itself or
         ' against addr1 / 2.
         If Mid(nompic, 1, 3) = "10F" Or nompic = "12F508" Or nompic = "12F509" Then
-            potpic12f1012 = True
+            pic10F12F50x = True
         End If
 
 
@@ -78,7 +78,7 @@ Public Class HexPic
 
             chk = chk + addr
             addr1 = addr
-            If potpic1016F = True Then
+            If halveAddr = True Then
                 addr = addr / 2
             End If
 
@@ -105,7 +105,7 @@ Public Class HexPic
                     Dim indice As Integer = extAddr + addr
 
                     ' A configuration record is stored at posConf instead of at its file address.
-                    If (np1012f = False And addr1 = posconfHex) Or (np1012f = True And potpic12f1012 = True And addr1 = posconfHex) Or (np1012f = True And potpic12f1012 = False And addr1 / 2 = posconfHex) Then
+                    If (np1012f = False And addr1 = posconfHex) Or (np1012f = True And pic10F12F50x = True And addr1 = posconfHex) Or (np1012f = True And pic10F12F50x = False And addr1 / 2 = posconfHex) Then
                         confPresent = True
                         indice = posConf
                     End If
