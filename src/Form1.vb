@@ -1913,7 +1913,7 @@ plAgain:
         puedecerrar = False
         Try
             Dim algun As Integer
-            algun = CInt(Integer.Parse(DT1.Rows(0)(0), Globalization.NumberStyles.HexNumber))
+            algun = Integer.Parse(DT1.Rows(0)(0), Globalization.NumberStyles.HexNumber)
             If algun <> &H3400 Then
                 MessageBox.Show("Incorrect file.", "Firmware update", MessageBoxButtons.OK)
                 Exit Sub
@@ -2106,7 +2106,7 @@ RestoEnc:
             ' warning is shown, but loading continues.
             If hp.confPresent = False Then
                 Dim nd0 As Integer
-                nd0 = CInt(Integer.Parse(DT1.Rows(0)(0), Globalization.NumberStyles.HexNumber))
+                nd0 = Integer.Parse(DT1.Rows(0)(0), Globalization.NumberStyles.HexNumber)
                 If nd0 <> &H2000 Then
                     Form1.messageboxShow("Hex file doesn't contain configuration word.")
                 End If

@@ -224,13 +224,12 @@ Public Class HexPic
 
         'Gets the number stored in e.substring(i,2) (Hexadecimal String) and parses it to convert
         ' the string input into a decimal number data) returning the value.
-        Dim data As Integer = Integer.Parse(e.Substring(i, 2), System.Globalization.NumberStyles.AllowHexSpecifier)
-        Return data
+        Return Integer.Parse(e.Substring(i, 2), System.Globalization.NumberStyles.AllowHexSpecifier)
 
     End Function
 
     Public Sub sort()
-        If dir Is Nothing = True Then Exit Sub
+        If dir Is Nothing Then Exit Sub
         ReDim ind(dir.Length - 1)
         Dim i As Integer
         For i = 0 To dir.Length - 1
@@ -297,7 +296,7 @@ Public Class HexPic
                 If mdirOld <> Right(direc, 4) Then
                     mdirOld = Right(direc, 4)
                     direc = ":02000004" & mdirOld
-                    direc = direc & obtChkSum((direc))
+                    direc = direc & obtChkSum(direc)
                     writer.WriteLine(direc)
                     mdir = Right(mdir, 4)
                 End If
@@ -331,7 +330,7 @@ Public Class HexPic
 
                 'Before ads the line to the hex file check if there are 8 bytes of 0xFF at the end of line
                 direc = ":" & Right("00" & Hex(Len(mdat) / 2), 2) & Right("0000" & mdir, 4) & "00" & mdat
-                direc = direc & obtChkSum((direc))
+                direc = direc & obtChkSum(direc)
 
                 If Mid(direc, 10, Len(direc) - 2 - 9) <> "FFFFFFFFFFFFFFFF" Then
                     writer.WriteLine(direc)
