@@ -223,7 +223,7 @@ Public Class HexPic
     Public Function deHex(ByVal e As String, ByVal i As Integer) As Integer
 
         'Gets the number stored in e.substring(i,2) (Hexadecimal String) and parses it to convert
-        ' the string input into a decimal number data) returning the value.
+        ' the string input into a decimal number) returning the value.
         Return Integer.Parse(e.Substring(i, 2), System.Globalization.NumberStyles.AllowHexSpecifier)
 
     End Function
