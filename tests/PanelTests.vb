@@ -111,10 +111,11 @@ Public Class PanelTests
                         Dim xprop As New Diagnostics.ProcessStartInfo("xprop", "-name """ & frm.Text & """ WM_STATE") With {.UseShellExecute = False, .RedirectStandardOutput = True}
                         Return Diagnostics.Process.Start(xprop).StandardOutput.ReadToEnd().Contains("Iconic")
                     End Function)
-            Click(frm, "btnAbout", False)
+            Dim aboutClick As IAsyncResult = Click(frm, "btnAbout", False)
             Dim about As Form3 = WaitFor(Function() Application.OpenForms.OfType(Of Form3).FirstOrDefault(Function(f) f.Visible))
             about.Invoke(Sub() about.Close())
-            WaitFor(Function() Not about.Visible)
+            ' A person's double-click on the corner comes only after the About click has returned.
+            WaitFor(Function() aboutClick.IsCompleted)
         Catch
             CloseWindow(frm)
             Throw

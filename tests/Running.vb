@@ -148,19 +148,22 @@ Public Module Running
         Return GetType(Form1).GetField(name, Members).GetValue(frm)
     End Function
 
-    ''' <summary>Raises a protected On... event method of a control on the UI thread.</summary>
-    Public Sub Raise(ByVal ctl As Control, ByVal method As String, ByVal e As EventArgs, Optional ByVal wait As Boolean = True)
+    ''' <summary>
+    ''' Raises a protected On... event method of a control on the UI thread; without wait, returns
+    ''' what tells when it has returned.
+    ''' </summary>
+    Public Function Raise(ByVal ctl As Control, ByVal method As String, ByVal e As EventArgs, Optional ByVal wait As Boolean = True) As IAsyncResult
         Dim m As MethodInfo = ctl.GetType().GetMethod(method, Members)
         If wait Then
             ctl.Invoke(Sub() m.Invoke(ctl, {e}))
-        Else
-            ctl.BeginInvoke(Sub() m.Invoke(ctl, {e}))
+            Return Nothing
         End If
-    End Sub
+        Return ctl.BeginInvoke(Sub() m.Invoke(ctl, {e}))
+    End Function
 
-    Public Sub Click(ByVal frm As Form1, ByVal name As String, Optional ByVal wait As Boolean = True)
-        Raise(frm.Controls(name), "OnClick", EventArgs.Empty, wait)
-    End Sub
+    Public Function Click(ByVal frm As Form1, ByVal name As String, Optional ByVal wait As Boolean = True) As IAsyncResult
+        Return Raise(frm.Controls(name), "OnClick", EventArgs.Empty, wait)
+    End Function
 
     Public Sub Key(ByVal frm As Form1, ByVal k As Keys)
         Raise(frm, "OnKeyDown", New KeyEventArgs(k))
@@ -172,7 +175,8 @@ Public Module Running
         Closed()
     End Sub
 
+    ''' <summary>Waits until Main has returned; fails when it has not in time.</summary>
     Public Sub Closed()
-        mainDone.WaitOne(30000)
+        If Not mainDone.WaitOne(30000) Then Throw New TimeoutException("The program did not end in time.")
     End Sub
 End Module
